@@ -1,0 +1,43 @@
+Imports Microsoft.WindowsCE.Forms
+Imports Microsoft.Win32
+
+Public Class StartTests
+    <Fact>
+    Sub MainLoadsTheSettingsOpensTheReadyWindowAndQuitEndsIt()
+        Registry.SetValue("HKEY_LOCAL_MACHINE\Software\youtubeplay\dotnet", "BufferSize", 4096)
+        OnUiThread(
+            Sub()
+                Dim seen As String = Nothing
+                Dim timer As New System.Windows.Forms.Timer With {.Interval = 100}
+                AddHandler timer.Tick,
+                    Sub()
+                        If mMain.mainForm Is Nothing OrElse Not mMain.mainForm.Visible Then Exit Sub
+                        timer.Stop()
+                        seen = String.Join("|", mMain.mainForm.uiProgress.Text, mMain.mainForm.uiSearch.Items(0),
+                            mMain.mainForm.uiSearch.Items.Count, mMain.mainForm.uiLogo.Image.Size, mMain.globConfig.trackBuffer.Value)
+                        mMain.mainForm.uiMenuQuit.PerformClick()
+                    End Sub
+                mMain.mainForm = Nothing
+                timer.Start()
+                mMain.Main(New String() {})
+                Assert.Equal("Ready|Feed: top_rated|8|{Width=60, Height=20}|4096", seen)
+            End Sub)
+    End Sub
+
+    <Fact>
+    Sub TheInfoBoxGoesBelowTheResultsInPortraitAndRightInLandscape()
+        OnUiThread(
+            Sub()
+                Dim main As fMain = StartProgram()
+                SystemSettings.ScreenOrientation = ScreenOrientation.Angle90
+                main.Width += 10
+                Assert.Equal(DockStyle.Right, main.uiInfo.Dock)
+                SystemSettings.ScreenOrientation = ScreenOrientation.Angle180
+                main.Width -= 10
+                Assert.Equal(DockStyle.None, main.uiInfo.Dock)
+                Assert.Equal(main.uiResults.Bottom + 2, main.uiInfo.Top)
+                Assert.Equal(68, main.uiInfo.Height)
+                SystemSettings.ScreenOrientation = ScreenOrientation.Angle0
+            End Sub)
+    End Sub
+End Class
