@@ -37,16 +37,20 @@ Friend Module Program
     End Sub
 
     ''' <summary>Loads the settings and shows the main window as mMain.Main does, without its loop.</summary>
-    Function StartProgram() As fMain
+    Function StartProgram(Optional ByVal file As String = Nothing) As fMain
         mMain.globConfig = New fConfig
         mMain.globConfig.LoadSettings()
         mMain.globConfig.trackResults.Value = 5
         mMain.globConfig.chkMP4.Checked = False
-        mMain.passedFile = Nothing
+        mMain.passedFile = file
         mMain.mainForm = New fMain
         mMain.mainForm.Show()
         Application.DoEvents()
         Return mMain.mainForm
+    End Function
+
+    Function PlayerOf(ByVal main As fMain) As fPlayer
+        Return CType(GetType(fMain).GetField("player", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(main), fPlayer)
     End Function
 
     ''' <summary>A tap on a control that has no PerformClick.</summary>
