@@ -382,11 +382,10 @@ partial Public Class fMain
 
 
                 outFile.Write(data, 0, result)
+                count += result
 
                 ' update progress text
                 result = responseStream.Read(data, 0, data.Length)
-
-                count += result
 
                 ' The sizes are shown in whole kilobytes, so 50000 bytes shows as 48kb.
                 uiProgress.Text = "Downloading " & Int(count / 1024) & "kb/" & Int(resp.ContentLength / 1024) & "kb"

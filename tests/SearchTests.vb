@@ -1,0 +1,70 @@
+Imports System.Net
+
+Public Class SearchTests
+    Friend Shared Function Titles(ByVal main As fMain) As String()
+        Return main.uiResults.Items.Cast(Of ListViewItem).Select(Function(i) i.Text).ToArray()
+    End Function
+
+    Friend Shared Function Search(ByVal text As String) As fMain
+        UseService()
+        Dim main As fMain = StartProgram()
+        main.uiSearch.Text = text
+        Tap(main.uiLogo)
+        Return main
+    End Function
+
+    <Fact>
+    Sub SearchListsTitlesWithThumbnailsAndTheSameTextAgainTheNextPage()
+        OnUiThread(
+            Sub()
+                Dim main As fMain = Search("THE")
+                Assert.Equal({"Bright chime", "Tuning the guitar", "Cat nap", "Cat jumps into a box", "Dog park morning"}, Titles(main))
+                Assert.Equal(5, main.uiResults.LargeImageList.Images.Count)
+                Assert.Equal({0, 1, 2, 3, 4}, main.uiResults.Items.Cast(Of ListViewItem).Select(Function(i) i.ImageIndex))
+                Assert.Equal("Ready", main.uiProgress.Text)
+                Tap(main.uiLogo)
+                Assert.Equal({"City skyline at night", "Rain on the window", "Surfing the big wave", "Chess opening traps"}, Titles(main))
+            End Sub)
+    End Sub
+
+    <Fact>
+    Sub AnEmptyBoxDoesNothingNoHitSaysNothingFoundAndNoServiceSaysSearchFailed()
+        OnUiThread(
+            Sub()
+                Dim main As fMain = Search("")
+                Dim said As List(Of String) = Answer(DialogResult.OK, DialogResult.OK)
+                Pump(Function() False, 0.3)
+                Assert.Empty(said)
+                main.uiSearch.Text = "tone zebra"
+                Tap(main.uiLogo)
+                Assert.Equal({"Nothing found"}, said)
+                Assert.Empty(Titles(main))
+                Dim closed As New Sockets.TcpListener(IPAddress.Loopback, 0)
+                closed.Start()
+                WebRequest.DefaultWebProxy = New WebProxy("127.0.0.1", CType(closed.LocalEndpoint, IPEndPoint).Port)
+                closed.Stop()
+                main.uiSearch.Text = "tone"
+                Tap(main.uiLogo)
+                Assert.Equal({"Nothing found", "Search failed, internet connection not working or timeout."}, said)
+                Assert.True(main.uiLogo.Enabled)
+                Assert.Equal("Ready", main.uiProgress.Text)
+            End Sub)
+    End Sub
+
+    <Fact>
+    Sub AFeedListsItsVideosAResultShowsItsInfoAndRelatedListsTheVideosSharingATag()
+        OnUiThread(
+            Sub()
+                UseService()
+                Dim main As fMain = StartProgram()
+                main.uiSearch.SelectedIndex = 0
+                Tap(main.uiLogo)
+                Assert.Equal({"Pure tone at 440 Hz", "Bright chime", "Cat jumps into a box", "Surfing the big wave"}, Titles(main))
+                main.uiResults.Items(0).Selected = True
+                Assert.Equal("A steady sine tone for tuning instruments." & vbCrLf & vbCrLf & "Rating: 4.5", main.uiInfo.Text)
+                Tap(main.uiRelated)
+                Assert.Equal("Related: aHq1tone440", main.uiSearch.Text)
+                Assert.Equal({"Bright chime", "Tuning the guitar", "Piano scales"}, Titles(main))
+            End Sub)
+    End Sub
+End Class
