@@ -7,8 +7,7 @@ Public Class PlayTests
     Sub PlayGetsTheTokenAndOpensTheGetVideoStreamInThePlayer()
         OnUiThread(
             Sub()
-                Dim main As fMain = SearchTests.Search("Pure tone")
-                main.uiResults.Items(0).Selected = True
+                Dim main As fMain = SearchTests.Pick("Pure tone", 0)
                 Dim log As String = PlayerLog(Sub() Tap(main.uiPlay))
                 Dim token As String = New cYouTube().GetSecurityCookie("aHq1tone440")
                 Assert.NotEqual("", token)

@@ -41,18 +41,12 @@ Public Class PlayerTests
     Sub AFileOnTheCommandLineOpensThePlayerAtOnce()
         OnUiThread(
             Sub()
-                Dim player As fPlayer = Nothing
-                Dim timer As New System.Windows.Forms.Timer With {.Interval = 100}
-                AddHandler timer.Tick,
-                    Sub()
-                        player = Application.OpenForms.OfType(Of fPlayer).FirstOrDefault()
-                        If player Is Nothing OrElse Not player.Visible Then Exit Sub
-                        timer.Stop()
-                        player.uiClose.PerformClick()
-                        mMain.mainForm.uiMenuQuit.PerformClick()
-                    End Sub
-                timer.Start()
-                Dim log As String = PlayerLog(Sub() mMain.Main(New String() {tone}))
+                Dim log As String = PlayerLog(
+                    Sub() RunMain({tone}, Function() Application.OpenForms.OfType(Of fPlayer).Any(Function(f) f.Visible),
+                        Sub()
+                            Application.OpenForms.OfType(Of fPlayer).First().uiClose.PerformClick()
+                            mMain.mainForm.uiMenuQuit.PerformClick()
+                        End Sub))
                 Assert.Contains("youtubeplay_Open(""" & tone & """", log)
                 Assert.Contains("youtubeplay_Close()", log)
                 Assert.Equal(tone, mMain.passedFile)

@@ -53,6 +53,19 @@ Friend Module Program
         Return CType(GetType(fMain).GetField("player", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(main), fPlayer)
     End Function
 
+    ''' <summary>Runs mMain.Main with args; once ready holds, act runs, and must end the program.</summary>
+    Sub RunMain(ByVal args As String(), ByVal ready As Func(Of Boolean), ByVal act As Action)
+        Dim timer As New System.Windows.Forms.Timer With {.Interval = 100}
+        AddHandler timer.Tick,
+            Sub()
+                If Not ready() Then Exit Sub
+                timer.Stop()
+                act()
+            End Sub
+        timer.Start()
+        mMain.Main(args)
+    End Sub
+
     ''' <summary>A tap on a control that has no PerformClick.</summary>
     Sub Tap(ByVal c As Control)
         GetType(Control).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, {EventArgs.Empty})

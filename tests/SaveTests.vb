@@ -3,8 +3,7 @@ Public Class SaveTests
     Sub SaveWritesTheServedFlvWithProgressInKbThenOffersTheMP3()
         OnUiThread(
             Sub()
-                Dim main As fMain = SearchTests.Search("Pure tone")
-                main.uiResults.Items(0).Selected = True
+                Dim main As fMain = SearchTests.Pick("Pure tone", 0)
                 Dim flv As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString() & ".flv")
                 Dim shown As New List(Of String)
                 AddHandler main.uiProgress.TextChanged, Sub() shown.Add(main.uiProgress.Text)
@@ -22,8 +21,7 @@ Public Class SaveTests
     Sub ASecondClickDuringTheDownloadAbortsItAndDeletesThePartialFile()
         OnUiThread(
             Sub()
-                Dim main As fMain = SearchTests.Search("Pure tone")
-                main.uiResults.Items(0).Selected = True
+                Dim main As fMain = SearchTests.Pick("Pure tone", 0)
                 Dim flv As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString() & ".flv")
                 Dim menu As String = Nothing
                 AddHandler main.uiProgress.TextChanged,

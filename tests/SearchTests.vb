@@ -13,6 +13,13 @@ Public Class SearchTests
         Return main
     End Function
 
+    ''' <summary>Searches for text and selects the result at index.</summary>
+    Friend Shared Function Pick(ByVal text As String, ByVal index As Integer) As fMain
+        Dim main As fMain = Search(text)
+        main.uiResults.Items(index).Selected = True
+        Return main
+    End Function
+
     <Fact>
     Sub SearchListsTitlesWithThumbnailsAndTheSameTextAgainTheNextPage()
         OnUiThread(

@@ -8,18 +8,13 @@ Public Class StartTests
         OnUiThread(
             Sub()
                 Dim seen As String = Nothing
-                Dim timer As New System.Windows.Forms.Timer With {.Interval = 100}
-                AddHandler timer.Tick,
+                mMain.mainForm = Nothing
+                RunMain(New String() {}, Function() mMain.mainForm IsNot Nothing AndAlso mMain.mainForm.Visible,
                     Sub()
-                        If mMain.mainForm Is Nothing OrElse Not mMain.mainForm.Visible Then Exit Sub
-                        timer.Stop()
                         seen = String.Join("|", mMain.mainForm.uiProgress.Text, mMain.mainForm.uiSearch.Items(0),
                             mMain.mainForm.uiSearch.Items.Count, mMain.mainForm.uiLogo.Image.Size, mMain.globConfig.trackBuffer.Value)
                         mMain.mainForm.uiMenuQuit.PerformClick()
-                    End Sub
-                mMain.mainForm = Nothing
-                timer.Start()
-                mMain.Main(New String() {})
+                    End Sub)
                 Assert.Equal("Ready|Feed: top_rated|8|{Width=60, Height=20}|4096", seen)
             End Sub)
     End Sub
