@@ -42,8 +42,8 @@ partial Public Class fMain
     ' *** Constants
     Private Const infoText = "Click thumbnail for info"
 
-    Private Sub fMain_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        ' form load
+    Private Sub fMain_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Shown
+        ' form load; runs once the form is shown, since a form hidden in its Load event shows all the same
 
         player = New fPlayer()
         ' When a file name was passed in, the player opens at once and the main form stays hidden.

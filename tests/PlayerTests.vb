@@ -42,7 +42,7 @@ Public Class PlayerTests
         OnUiThread(
             Sub()
                 Dim log As String = PlayerLog(
-                    Sub() RunMain({tone}, Function() Application.OpenForms.OfType(Of fPlayer).Any(Function(f) f.Visible),
+                    Sub() RunMain({tone}, Function() Application.OpenForms.OfType(Of fPlayer).Any(Function(f) f.Visible) And Not mMain.mainForm.Visible,
                         Sub()
                             Application.OpenForms.OfType(Of fPlayer).First().uiClose.PerformClick()
                             mMain.mainForm.uiMenuQuit.PerformClick()

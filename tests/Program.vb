@@ -137,7 +137,9 @@ Friend Module Program
             probe.Stop()
             service = Process.Start(New ProcessStartInfo("mono", """" & Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "VideoService.exe") & """ " & ServicePort) With {.UseShellExecute = False, .RedirectStandardOutput = True})
             service.StandardOutput.ReadLine()
-            AddHandler AppDomain.CurrentDomain.ProcessExit, Sub() service.Kill()
+            Dim stopService As EventHandler = Sub() If Not service.HasExited Then service.Kill()
+            AddHandler AppDomain.CurrentDomain.ProcessExit, stopService
+            AddHandler AppDomain.CurrentDomain.DomainUnload, stopService
         End If
         WebRequest.DefaultWebProxy = New WebProxy("127.0.0.1", ServicePort)
     End Sub
