@@ -14,7 +14,7 @@ Friend Module Program
     Public ReadOnly Data As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "data")
     Public ReadOnly Media As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "media")
     Private service As Process
-    Public ServicePort As Integer
+    Private ServicePort As Integer
 
     ''' <summary>Runs body on a new STA thread, as the program's own, and closes its forms after.</summary>
     Sub OnUiThread(ByVal body As Action)
