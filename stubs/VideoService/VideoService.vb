@@ -76,8 +76,7 @@ Public Module VideoService
         Dim query As Dictionary(Of String, String) = ParseQuery(url.Query)
         Dim parts As String() = url.AbsolutePath.Trim("/"c).Split("/"c)
         Dim video As Video = Nothing
-        Dim id As String = Nothing
-        query.TryGetValue("video_id", id)
+        Dim id As String = Value(query, "video_id")
 
         Select Case url.Host
             Case "gdata.youtube.com"
@@ -119,10 +118,9 @@ Public Module VideoService
         Return catalogue.FirstOrDefault(Function(v) v.Id = id)
     End Function
 
-    Private Function Value(ByVal query As Dictionary(Of String, String), ByVal name As String) As String
-        Dim found As String = ""
-        query.TryGetValue(name, found)
-        Return found
+    Private Function Value(ByVal query As Dictionary(Of String, String), ByVal name As String, Optional ByVal missing As String = "") As String
+        Dim found As String = Nothing
+        Return If(query.TryGetValue(name, found), found, missing)
     End Function
 
     Private Function ParseQuery(ByVal query As String) As Dictionary(Of String, String)
@@ -145,8 +143,8 @@ Public Module VideoService
     Private Sub Feed(ByVal stream As Stream, ByVal query As Dictionary(Of String, String), ByVal videos As IEnumerable(Of Video))
         Const ATOM = "http://www.w3.org/2005/Atom", MEDIA = "http://search.yahoo.com/mrss/"
         Const GD = "http://schemas.google.com/g/2005", YT = "http://gdata.youtube.com/schemas/2007"
-        Dim start As Integer = CInt(If(Value(query, "start-index") = "", "1", Value(query, "start-index")))
-        Dim max As Integer = CInt(If(Value(query, "max-results") = "", "25", Value(query, "max-results")))
+        Dim start As Integer = CInt(Value(query, "start-index", "1"))
+        Dim max As Integer = CInt(Value(query, "max-results", "25"))
         Dim body As New MemoryStream
         Using x As XmlWriter = XmlWriter.Create(body, New XmlWriterSettings With {.Encoding = New UTF8Encoding(False)})
             x.WriteStartElement("feed", ATOM)

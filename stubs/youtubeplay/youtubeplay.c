@@ -174,9 +174,9 @@ int32_t youtubeplay_Close(void)
 
 int32_t youtubeplay_Process(void)
 {
-    advance();
-    fprintf(stderr, "youtubeplay_Process() = %d\n", playing && position < length);
-    return playing && position < length;
+    advance(); /* stops playing at the end */
+    fprintf(stderr, "youtubeplay_Process() = %d\n", playing);
+    return playing;
 }
 
 int32_t youtubeplay_Fullscreen(int32_t fs)
