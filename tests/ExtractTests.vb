@@ -1,6 +1,6 @@
 Public Class ExtractTests
     Private Function Extract(ByVal source As String, ByRef mp3 As String) As List(Of String)
-        Dim flv As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString() & ".flv")
+        Dim flv As String = NewFlvPath()
         File.Copy(source, flv)
         mp3 = Path.ChangeExtension(flv, ".mp3")
         Dim main As fMain = StartProgram()

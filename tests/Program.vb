@@ -49,6 +49,11 @@ Friend Module Program
         Return mMain.mainForm
     End Function
 
+    ''' <summary>A new path for an .flv in the temporary folder; nothing is there yet.</summary>
+    Function NewFlvPath() As String
+        Return Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString() & ".flv")
+    End Function
+
     Function PlayerOf(ByVal main As fMain) As fPlayer
         Return CType(GetType(fMain).GetField("player", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(main), fPlayer)
     End Function

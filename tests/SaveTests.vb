@@ -4,7 +4,7 @@ Public Class SaveTests
         OnUiThread(
             Sub()
                 Dim main As fMain = SearchTests.Pick("Pure tone", 0)
-                Dim flv As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString() & ".flv")
+                Dim flv As String = NewFlvPath()
                 Dim shown As New List(Of String)
                 AddHandler main.uiProgress.TextChanged, Sub() shown.Add(main.uiProgress.Text)
                 Dim said As List(Of String) = Answer(flv, DialogResult.Yes, DialogResult.OK)
@@ -22,7 +22,7 @@ Public Class SaveTests
         OnUiThread(
             Sub()
                 Dim main As fMain = SearchTests.Pick("Pure tone", 0)
-                Dim flv As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString() & ".flv")
+                Dim flv As String = NewFlvPath()
                 Dim menu As String = Nothing
                 AddHandler main.uiProgress.TextChanged,
                     Sub()
