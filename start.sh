@@ -6,6 +6,7 @@ here=$(cd "$(dirname "$0")" && pwd)
 port=${VIDEOSERVICE_PORT:-8480}
 dotnet build "$here/src/youtubeplay.vbproj" -v q -nologo >/dev/null
 dotnet build "$here/stubs/VideoService/VideoService.vbproj" -v q -nologo >/dev/null
+dotnet build "$here/stubs/StreamingPlayer/StreamingPlayer.vbproj" -v q -nologo >/dev/null
 mono "$here/stubs/VideoService/bin/Debug/net48/VideoService.exe" "$port" &
 service=$!
 trap 'kill $service' EXIT
