@@ -144,7 +144,7 @@ Partial Class fMain
         Me.uiPlay.Size = New System.Drawing.Size(120, 16)
         Me.uiPlay.TabIndex = 37
         Me.uiPlay.Text = "Play"
-        Me.uiPlay.TextAlign = System.Drawing.ContentAlignment.TopCenter
+        Me.uiPlay.TextAlign = System.Drawing.ContentAlignment.TopLeft
         '
         'uiRelated
         '
@@ -156,7 +156,7 @@ Partial Class fMain
         Me.uiRelated.Size = New System.Drawing.Size(120, 16)
         Me.uiRelated.TabIndex = 36
         Me.uiRelated.Text = "Related"
-        Me.uiRelated.TextAlign = System.Drawing.ContentAlignment.TopCenter
+        Me.uiRelated.TextAlign = System.Drawing.ContentAlignment.TopLeft
         '
         'fMain
         '
@@ -165,8 +165,8 @@ Partial Class fMain
         Me.AutoScroll = True
         Me.BackColor = System.Drawing.Color.Black
         Me.ClientSize = New System.Drawing.Size(240, 268)
-        Me.Controls.Add(Me.uiPlay)
         Me.Controls.Add(Me.uiRelated)
+        Me.Controls.Add(Me.uiPlay)
         Me.Controls.Add(Me.uiSearch)
         Me.Controls.Add(Me.uiInfo)
         Me.Controls.Add(Me.uiResults)
