@@ -90,6 +90,9 @@ Friend Module Program
     ''' with it, a String is typed as the file name of a file dialog. Returns the message texts.
     ''' </summary>
     Function Answer(ByVal ParamArray replies As Object()) As List(Of String)
+        ' Mono's file dialog opens in the folder it showed last (~/.mono/mwf_config), and its Open or Save
+        ' never returns once that folder is gone: so each dialog opens in the temporary folder instead.
+        GetType(Form).Assembly.GetType("System.Windows.Forms.MWFConfig").GetMethod("SetValue").Invoke(Nothing, {"FileDialog", "LastFolder", Path.GetTempPath()})
         Dim texts As New List(Of String)
         Dim queue As New Queue(Of Object)(replies)
         Dim timer As New System.Windows.Forms.Timer With {.Interval = 50}
