@@ -153,7 +153,7 @@ partial Public Class fMain
                 thumbList.Images.Add(New Bitmap(thumbStream))
 
                 ' setup listview entry to use image
-                uiResults.Items.Item(j).ImageIndex = j
+                uiResults.Items.Item(j).ImageIndex = thumbList.Images.Count - 1
 
                 Application.DoEvents()
             End If

@@ -20,6 +20,31 @@ Public Class SearchTests
         Return main
     End Function
 
+    ''' <summary>The url of a port on this machine that nothing listens on.</summary>
+    Private Shared Function ClosedPort() As Uri
+        Dim closed As New Sockets.TcpListener(IPAddress.Loopback, 0)
+        closed.Start()
+        Dim url As New Uri("http://127.0.0.1:" & CType(closed.LocalEndpoint, IPEndPoint).Port)
+        closed.Stop()
+        Return url
+    End Function
+
+    ''' <summary>Hands every url to the service stand-in, but the refused one to a closed port.</summary>
+    Private Class Refusing
+        Implements IWebProxy
+        Public Service As Uri = CType(WebRequest.DefaultWebProxy, WebProxy).Address
+        Public Refused As String
+        Public Property Credentials As ICredentials Implements IWebProxy.Credentials
+
+        Public Function GetProxy(ByVal destination As Uri) As Uri Implements IWebProxy.GetProxy
+            Return If(destination.AbsoluteUri = Refused, ClosedPort(), Service)
+        End Function
+
+        Public Function IsBypassed(ByVal host As Uri) As Boolean Implements IWebProxy.IsBypassed
+            Return False
+        End Function
+    End Class
+
     <Fact>
     Sub SearchListsTitlesWithThumbnailsAndTheSameTextAgainTheNextPage()
         OnUiThread(
@@ -35,6 +60,21 @@ Public Class SearchTests
     End Sub
 
     <Fact>
+    Sub AThumbnailThatFailsLeavesItsTitleWithoutAPictureAndTheNextTitleWithItsOwn()
+        OnUiThread(
+            Sub()
+                UseService()
+                WebRequest.DefaultWebProxy = New Refusing With {.Refused = "http://img.youtube.com/vi/dPm4catnap1/default.jpg"}
+                Dim main As fMain = StartProgram()
+                main.uiSearch.Text = "cat"
+                Tap(main.uiLogo)
+                Assert.Equal({"Cat nap", "Cat jumps into a box"}, Titles(main))
+                Assert.Equal(1, main.uiResults.LargeImageList.Images.Count)
+                Assert.Equal({-1, 0}, main.uiResults.Items.Cast(Of ListViewItem).Select(Function(i) i.ImageIndex))
+            End Sub)
+    End Sub
+
+    <Fact>
     Sub AnEmptyBoxDoesNothingNoHitSaysNothingFoundAndNoServiceSaysSearchFailed()
         OnUiThread(
             Sub()
@@ -46,10 +86,7 @@ Public Class SearchTests
                 Tap(main.uiLogo)
                 Assert.Equal({"Nothing found"}, said)
                 Assert.Empty(Titles(main))
-                Dim closed As New Sockets.TcpListener(IPAddress.Loopback, 0)
-                closed.Start()
-                WebRequest.DefaultWebProxy = New WebProxy("127.0.0.1", CType(closed.LocalEndpoint, IPEndPoint).Port)
-                closed.Stop()
+                WebRequest.DefaultWebProxy = New WebProxy(ClosedPort())
                 main.uiSearch.Text = "tone"
                 Tap(main.uiLogo)
                 Assert.Equal({"Nothing found", "Search failed, internet connection not working or timeout."}, said)
