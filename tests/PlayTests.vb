@@ -33,7 +33,8 @@ Public Class PlayTests
                     main.uiResults.Items(i).Selected = False
                 Next
                 Pump(Function() File.ReadAllLines(urls).Length = 2)
-                Assert.Equal({"rtsp://rtsp.youtube.com/gIo7skyline/6/video.3gp", "rtsp://rtsp.youtube.com/bKz2chime88/1/video.3gp"}, File.ReadAllLines(urls))
+                ' The two players run side by side, so their lines may come in either order.
+                Assert.Equal({"rtsp://rtsp.youtube.com/bKz2chime88/1/video.3gp", "rtsp://rtsp.youtube.com/gIo7skyline/6/video.3gp"}, File.ReadAllLines(urls).OrderBy(Function(u) u))
 
                 main.uiResults.Items(3).Selected = True
                 Dim said As List(Of String) = Answer(DialogResult.OK)
