@@ -136,13 +136,19 @@ Friend Module Program
         Return IO.File.ReadAllText(file)
     End Function
 
+    ''' <summary>A port on this machine that nothing listens on.</summary>
+    Function FreePort() As Integer
+        Dim probe As New Sockets.TcpListener(IPAddress.Loopback, 0)
+        probe.Start()
+        Dim port As Integer = CType(probe.LocalEndpoint, IPEndPoint).Port
+        probe.Stop()
+        Return port
+    End Function
+
     ''' <summary>Starts the video service stand-in once, as the start script does, and points the proxy at it.</summary>
     Sub UseService()
         If service Is Nothing Then
-            Dim probe As New Sockets.TcpListener(IPAddress.Loopback, 0)
-            probe.Start()
-            ServicePort = CType(probe.LocalEndpoint, IPEndPoint).Port
-            probe.Stop()
+            ServicePort = FreePort()
             service = Process.Start(New ProcessStartInfo("mono", """" & Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "VideoService.exe") & """ " & ServicePort) With {.UseShellExecute = False, .RedirectStandardOutput = True})
             service.StandardOutput.ReadLine()
             Dim stopService As EventHandler = Sub() If Not service.HasExited Then service.Kill()

@@ -20,15 +20,6 @@ Public Class SearchTests
         Return main
     End Function
 
-    ''' <summary>The url of a port on this machine that nothing listens on.</summary>
-    Private Shared Function ClosedPort() As Uri
-        Dim closed As New Sockets.TcpListener(IPAddress.Loopback, 0)
-        closed.Start()
-        Dim url As New Uri("http://127.0.0.1:" & CType(closed.LocalEndpoint, IPEndPoint).Port)
-        closed.Stop()
-        Return url
-    End Function
-
     ''' <summary>Hands every url to the service stand-in, but the refused one to a closed port.</summary>
     Private Class Refusing
         Implements IWebProxy
@@ -37,7 +28,7 @@ Public Class SearchTests
         Public Property Credentials As ICredentials Implements IWebProxy.Credentials
 
         Public Function GetProxy(ByVal destination As Uri) As Uri Implements IWebProxy.GetProxy
-            Return If(destination.AbsoluteUri = Refused, ClosedPort(), Service)
+            Return If(destination.AbsoluteUri = Refused, New Uri("http://127.0.0.1:" & FreePort()), Service)
         End Function
 
         Public Function IsBypassed(ByVal host As Uri) As Boolean Implements IWebProxy.IsBypassed
@@ -86,7 +77,7 @@ Public Class SearchTests
                 Tap(main.uiLogo)
                 Assert.Equal({"Nothing found"}, said)
                 Assert.Empty(Titles(main))
-                WebRequest.DefaultWebProxy = New WebProxy(ClosedPort())
+                WebRequest.DefaultWebProxy = New WebProxy("127.0.0.1", FreePort())
                 main.uiSearch.Text = "tone"
                 Tap(main.uiLogo)
                 Assert.Equal({"Nothing found", "Search failed, internet connection not working or timeout."}, said)
