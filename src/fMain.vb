@@ -430,6 +430,8 @@ partial Public Class fMain
 
         ' get the selected video
         If uiResults.SelectedIndices.Count < 1 Then Exit Sub
+        ' The logo is disabled while a search runs, so Related starts no second search then.
+        If Not uiLogo.Enabled Then Exit Sub
 
         i = uiResults.SelectedIndices(0)
 

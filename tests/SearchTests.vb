@@ -97,9 +97,17 @@ Public Class SearchTests
                 Assert.Equal({"Pure tone at 440 Hz", "Bright chime", "Cat jumps into a box", "Surfing the big wave"}, Titles(main))
                 main.uiResults.Items(0).Selected = True
                 Assert.Equal("A steady sine tone for tuning instruments." & vbCrLf & vbCrLf & "Rating: 4.5", main.uiInfo.Text)
+                ' A second Related, clicked while the thumbnails download, starts no search of its own.
+                AddHandler main.uiProgress.TextChanged,
+                    Sub()
+                        If main.uiProgress.Text <> "Downloading thumbnail 2 of 3" OrElse main.uiSearch.Text <> "Related: aHq1tone440" Then Exit Sub
+                        main.uiResults.Items(0).Selected = True
+                        Tap(main.uiRelated)
+                    End Sub
                 Tap(main.uiRelated)
                 Assert.Equal("Related: aHq1tone440", main.uiSearch.Text)
                 Assert.Equal({"Bright chime", "Tuning the guitar", "Piano scales"}, Titles(main))
+                Assert.Equal({0, 1, 2}, main.uiResults.Items.Cast(Of ListViewItem).Select(Function(i) i.ImageIndex))
             End Sub)
     End Sub
 End Class
