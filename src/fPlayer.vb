@@ -276,7 +276,7 @@ Public Class fPlayer
         End If
 
         If e.KeyCode = Keys.Right Then
-            error_ = youtubeplay_SetParameter(73, -1)
+            error_ = youtubeplay_SetParameter(155, -1)
         End If
 
         If e.KeyCode = Keys.Enter Then

@@ -9,8 +9,8 @@
 
 #define PLAYER_PLAY 50
 #define PLAYER_VOLUME 64
-#define PLAYER_FFWD 73
 #define PLAYER_MOVEBACK 154
+#define PLAYER_MOVEFFWD 155
 #define PLAYER_STOP 178
 #define NOMINAL_LENGTH 60000 /* ms, for a url that cannot be read */
 #define STEP 5000            /* ms moved by one step back or forward */
@@ -88,7 +88,7 @@ int32_t youtubeplay_SetParameter(int32_t param, int32_t val)
         set_playing(0);
     else if (param == PLAYER_MOVEBACK)
         seek((int64_t)position - STEP);
-    else if (param == PLAYER_FFWD)
+    else if (param == PLAYER_MOVEFFWD)
         seek((int64_t)position + STEP);
     params[param] = val;
     return 0;
