@@ -45,7 +45,7 @@ Public Class cYouTube
             'get related videos to selected video
             queryUrl = "http://gdata.youtube.com/feeds/api/videos/" & Mid(searchString, 10) & "/related?max-results=" & max & "&start-index=" & start & "&racy=include"
         Else
-            queryUrl = "http://gdata.youtube.com/feeds/api/videos?vq=" & searchString & "&max-results=" & max & "&start-index=" & start & "&racy=include"
+            queryUrl = "http://gdata.youtube.com/feeds/api/videos?vq=" & Uri.EscapeDataString(searchString) & "&max-results=" & max & "&start-index=" & start & "&racy=include"
         End If
         'send query
         webReq = HttpWebRequest.Create(queryUrl)
@@ -55,77 +55,80 @@ Public Class cYouTube
         webResp = webReq.GetResponse
         resStream = webResp.GetResponseStream
 
-        'parse youtube reply
-        Dim xmlReader = New XmlTextReader(resStream)
-        While (xmlReader.Read())
-            If (xmlReader.NodeType = XmlNodeType.Element) Then
-                'found new element
-                xmlElement = xmlReader.Name()
-                'check if new video def started
-                If (xmlElement = "entry") Then
-                    'adding new video
-                    videoFound = videoFound + 1
-                    ' The array grows by one per entry, so its length always equals the entries
-                    ' read. It stays Nothing when the reply has no entry.
-                    ReDim Preserve videosInfo(videoFound)
-                End If
-                'video rating
-                If (xmlElement = "gd:rating") Then
-                    videosInfo(videoFound).Rating = xmlReader("average")
-                End If
-                'get video source
-                If xmlElement = "media:content" Then
-                    ' Only formats 1 and 6 are kept; other media:content formats are ignored.
-                    If (xmlReader("yt:format") = "1") Then
-                        'medium quality video
-                        videosInfo(videoFound).MP4fmt1 = xmlReader("url")
+        ' The reply is closed in Finally, also when the parsing below throws.
+        Try
+            'parse youtube reply
+            Dim xmlReader = New XmlTextReader(resStream)
+            While (xmlReader.Read())
+                If (xmlReader.NodeType = XmlNodeType.Element) Then
+                    'found new element
+                    xmlElement = xmlReader.Name()
+                    'check if new video def started
+                    If (xmlElement = "entry") Then
+                        'adding new video
+                        videoFound = videoFound + 1
+                        ' The array grows by one per entry, so its length always equals the entries
+                        ' read. It stays Nothing when the reply has no entry.
+                        ReDim Preserve videosInfo(videoFound)
                     End If
-                    If (xmlReader("yt:format") = "6") Then
-                        'hq quality video
-                        videosInfo(videoFound).MP4fmt6 = xmlReader("url")
+                    'video rating
+                    If (xmlElement = "gd:rating") Then
+                        videosInfo(videoFound).Rating = xmlReader("average")
+                    End If
+                    'get video source
+                    If xmlElement = "media:content" Then
+                        ' Only formats 1 and 6 are kept; other media:content formats are ignored.
+                        If (xmlReader("yt:format") = "1") Then
+                            'medium quality video
+                            videosInfo(videoFound).MP4fmt1 = xmlReader("url")
+                        End If
+                        If (xmlReader("yt:format") = "6") Then
+                            'hq quality video
+                            videosInfo(videoFound).MP4fmt6 = xmlReader("url")
+                        End If
+                    End If
+                    'duration of video
+                    If xmlElement = "yt:duration" Then
+                        ' The seconds attribute string is converted implicitly; a non-numeric value
+                        ' throws.
+                        videosInfo(videoFound).Duration = xmlReader("seconds")
                     End If
                 End If
-                'duration of video
-                If xmlElement = "yt:duration" Then
-                    ' The seconds attribute string is converted implicitly; a non-numeric value
-                    ' throws.
-                    videosInfo(videoFound).Duration = xmlReader("seconds")
+                ' xmlElement keeps the last opened element's name, so each text node belongs to that
+                ' element.
+                If (xmlReader.NodeType = XmlNodeType.Text And videoFound > -1) Then
+                    'this is video info
+                    If xmlElement = "id" Then
+                        'get video id
+                        If (InStr(xmlReader.Value, "http://gdata.youtube.com/feeds/api/videos/") > 0) Then
+                            ' Stripping the prefix leaves only the id: ".../feeds/api/videos/abc"
+                            ' gives "abc".
+                            videosInfo(videoFound).VideoId = Replace(xmlReader.Value, "http://gdata.youtube.com/feeds/api/videos/", "")
+                        Else
+                            'function can not find video id
+                            Throw New Exception("Couldn't extract video id from: " & xmlReader.Value)
+                        End If
+                    End If
+
+                    'get video Title
+                    If xmlElement = "media:title" Then
+                        videosInfo(videoFound).Title = xmlReader.Value
+                    End If
+                    'get video description
+                    If xmlElement = "media:description" Then
+                        videosInfo(videoFound).Desc = xmlReader.Value
+                    End If
                 End If
+            End While
+        Finally
+            If (Not (webResp Is Nothing)) Then
+                webResp.Close()
             End If
-            ' xmlElement keeps the last opened element's name, so each text node belongs to that
-            ' element.
-            If (xmlReader.NodeType = XmlNodeType.Text And videoFound > -1) Then
-                'this is video info
-                If xmlElement = "id" Then
-                    'get video id
-                    If (InStr(xmlReader.Value, "http://gdata.youtube.com/feeds/api/videos/") > 0) Then
-                        ' Stripping the prefix leaves only the id: ".../feeds/api/videos/abc"
-                        ' gives "abc".
-                        videosInfo(videoFound).VideoId = Replace(xmlReader.Value, "http://gdata.youtube.com/feeds/api/videos/", "")
-                    Else
-                        'function can not find video id
-                        Throw New Exception("Couldn't extract video id from: " & xmlReader.Value)
-                    End If
-                End If
 
-                'get video Title
-                If xmlElement = "media:title" Then
-                    videosInfo(videoFound).Title = xmlReader.Value
-                End If
-                'get video description
-                If xmlElement = "media:description" Then
-                    videosInfo(videoFound).Desc = xmlReader.Value
-                End If
+            If (Not (resStream Is Nothing)) Then
+                resStream.Close()
             End If
-        End While
-
-        If (Not (webResp Is Nothing)) Then
-            webResp.Close()
-        End If
-
-        If (Not (resStream Is Nothing)) Then
-            resStream.Close()
-        End If
+        End Try
 
         Return videosInfo
 
