@@ -396,9 +396,11 @@ partial Public Class fMain
         Catch
             ' error during download, delete file
             If outFile IsNot Nothing Then outFile.Close()
+            If responseStream IsNot Nothing Then responseStream.Close()
             ' Any failure from the request through the last write ends here, and the partial file
             ' is deleted.
             File.Delete(savefileDialog.FileName)
+            uiProgress.Text = "Download failed"
             uiMenuSave.Text = "Save"
             Exit Sub
         End Try
