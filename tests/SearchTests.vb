@@ -5,6 +5,10 @@ Public Class SearchTests
         Return main.uiResults.Items.Cast(Of ListViewItem).Select(Function(i) i.Text).ToArray()
     End Function
 
+    Private Shared Function ImageIndexes(ByVal main As fMain) As Integer()
+        Return main.uiResults.Items.Cast(Of ListViewItem).Select(Function(i) i.ImageIndex).ToArray()
+    End Function
+
     Friend Shared Function Search(ByVal text As String) As fMain
         UseService()
         Dim main As fMain = StartProgram()
@@ -43,7 +47,7 @@ Public Class SearchTests
                 Dim main As fMain = Search("THE")
                 Assert.Equal({"Bright chime", "Tuning the guitar", "Cat nap", "Cat jumps into a box", "Dog park morning"}, Titles(main))
                 Assert.Equal(5, main.uiResults.LargeImageList.Images.Count)
-                Assert.Equal({0, 1, 2, 3, 4}, main.uiResults.Items.Cast(Of ListViewItem).Select(Function(i) i.ImageIndex))
+                Assert.Equal({0, 1, 2, 3, 4}, ImageIndexes(main))
                 Assert.Equal("Ready", main.uiProgress.Text)
                 Tap(main.uiLogo)
                 Assert.Equal({"City skyline at night", "Rain on the window", "Surfing the big wave", "Chess opening traps"}, Titles(main))
@@ -61,7 +65,7 @@ Public Class SearchTests
                 Tap(main.uiLogo)
                 Assert.Equal({"Cat nap", "Cat jumps into a box"}, Titles(main))
                 Assert.Equal(1, main.uiResults.LargeImageList.Images.Count)
-                Assert.Equal({-1, 0}, main.uiResults.Items.Cast(Of ListViewItem).Select(Function(i) i.ImageIndex))
+                Assert.Equal({-1, 0}, ImageIndexes(main))
             End Sub)
     End Sub
 
@@ -107,7 +111,7 @@ Public Class SearchTests
                 Tap(main.uiRelated)
                 Assert.Equal("Related: aHq1tone440", main.uiSearch.Text)
                 Assert.Equal({"Bright chime", "Tuning the guitar", "Piano scales"}, Titles(main))
-                Assert.Equal({0, 1, 2}, main.uiResults.Items.Cast(Of ListViewItem).Select(Function(i) i.ImageIndex))
+                Assert.Equal({0, 1, 2}, ImageIndexes(main))
             End Sub)
     End Sub
 End Class
