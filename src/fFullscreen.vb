@@ -9,8 +9,8 @@ Public Class fFullscreen
     End Sub
 
     Private Sub fFullscreen_Deactivate(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Deactivate
-        ' Losing focus is reported to the native player through parameter 178.
-        myoutubeplay.youtubeplay_SetParameter(178, -1)
+        ' Losing focus stops the native player, as fPlayer's Deactivate does.
+        myoutubeplay.youtubeplay_SetParameter(Params.PLAYER_STOP, -1)
     End Sub
 
     Private Sub fFullscreen_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize

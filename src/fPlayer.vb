@@ -16,7 +16,7 @@ Public Class fPlayer
         ' Acts only while the fullscreen form is showing; PlayVideo also restarts the position
         ' timer.
         If fullscreen.Visible = True Then
-            If youtubeplay_Fullscreen(0) = 0 Then
+            If youtubeplay_Fullscreen(0) = ERR_NONE Then
                 Me.Show()
                 fullscreen.Hide()
                 PlayVideo()
@@ -27,7 +27,7 @@ Public Class fPlayer
     End Sub
 
     Private Sub SetFullscreen()
-        If youtubeplay_Fullscreen(1) = 0 Then
+        If youtubeplay_Fullscreen(1) = ERR_NONE Then
             fullscreen.Show()
             Me.Hide()
         Else
@@ -52,19 +52,19 @@ Public Class fPlayer
         Application.DoEvents()
 
         Dim error_ As Integer
-        error_ = youtubeplay_SetParameter(32, mMain.globConfig.trackBuffer.Value)
+        error_ = youtubeplay_SetParameter(Params.PLAYER_BUFFER_SIZE, mMain.globConfig.trackBuffer.Value)
         ' The offset is divided by 1000 and scaled by 2^14, for example 250 gives 0.25 * 16384 =
         ' 4096. Return codes of these setup calls are ignored.
-        error_ = youtubeplay_SetAdvanced(44, CInt(mMain.globConfig.trackAVOffset.Value / 1000 * (2 ^ 14)))
+        error_ = youtubeplay_SetAdvanced(Advanced.ADVANCED_AVOFFSET, CInt(mMain.globConfig.trackAVOffset.Value / 1000 * (2 ^ 14)))
 
         ' Picture rectangle is pVideo's position offset by the form's, the same rectangle
         ' fPlayer_Resize sends to SetExtents.
-        If youtubeplay_Open(url, Me.Left + pVideo.Left, Me.Top + pVideo.Top, pVideo.Width, pVideo.Height, 0, CInt(Me.Handle)) <> 0 Then
+        If youtubeplay_Open(url, Me.Left + pVideo.Left, Me.Top + pVideo.Top, pVideo.Width, pVideo.Height, 0, CInt(Me.Handle)) <> ERR_NONE Then
             MsgBox("Failed to open")
             Exit Sub
         End If
 
-        error_ = youtubeplay_SetParameter(34, 0)
+        error_ = youtubeplay_SetParameter(Params.PLAYER_REPEAT, 0)
         error_ = youtubeplay_SetPosition(1, 0)
 
         PlayVideo()
@@ -77,12 +77,12 @@ Public Class fPlayer
         Dim error_ As Integer
         error_ = youtubeplay_Play()
         ' Returns before the timer is enabled, so polling never starts after a failed play.
-        If error_ <> 0 Then
+        If error_ <> ERR_NONE Then
             MsgBox("Failed to play: " & error_)
             Exit Sub
         End If
 
-        error_ = youtubeplay_GetParameter(64, trackVol.Value)
+        error_ = youtubeplay_GetParameter(Params.PLAYER_VOLUME, trackVol.Value)
         uiInfo.Text = title
         Application.DoEvents()
         timer1.Enabled = True
@@ -92,7 +92,7 @@ Public Class fPlayer
         uiInfo.Text = "Pausing video"
         Application.DoEvents()
 
-        If youtubeplay_SetParameter(50, 0) <> 0 Then
+        If youtubeplay_SetParameter(Params.PLAYER_PLAY, 0) <> ERR_NONE Then
             MsgBox("Failed to pause")
             Exit Sub
         End If
@@ -107,14 +107,14 @@ Public Class fPlayer
         ' Sends the same call as Stop, once, then clears playing so a later deactivate sends
         ' nothing.
         If playing = True Then
-            youtubeplay_SetParameter(178, -1)
+            youtubeplay_SetParameter(Params.PLAYER_STOP, -1)
             playing = False
         End If
     End Sub
 
     Private Sub fPlayer_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' A failed init is only reported; loading continues.
-        If youtubeplay_Init() <> 0 Then
+        If youtubeplay_Init() <> ERR_NONE Then
             MsgBox("Failed to initialize")
         End If
         fullscreen = New fFullscreen
@@ -126,7 +126,7 @@ Public Class fPlayer
         ' Volume changes go to the player only after a tick has set playing and while this form is
         ' visible.
         If Me.Visible = True And playing = True Then
-            youtubeplay_SetParameter(64, trackVol.Value)
+            youtubeplay_SetParameter(Params.PLAYER_VOLUME, trackVol.Value)
             Application.DoEvents()
         End If
     End Sub
@@ -143,7 +143,7 @@ Public Class fPlayer
         If youtubeplay_Process() <> 0 Then
 
             error_ = youtubeplay_GetPosition(duration, position)
-            If error_ <> 0 Then
+            If error_ <> ERR_NONE Then
                 MsgBox("Failed to get position")
             End If
             If duration <> trackPosition.Maximum Then
@@ -154,7 +154,7 @@ Public Class fPlayer
             If duration >= position Then
                 trackPosition.Value = position
             End If
-            error_ = youtubeplay_GetParameter(64, trackVol.Value)
+            error_ = youtubeplay_GetParameter(Params.PLAYER_VOLUME, trackVol.Value)
             playing = True
         Else
             uiInfo.Text = "Stopped"
@@ -186,15 +186,15 @@ Public Class fPlayer
         If (SystemSettings.ScreenOrientation = ScreenOrientation.Angle0 Or _
             SystemSettings.ScreenOrientation = ScreenOrientation.Angle180) _
             And portrait = True Then
-            youtubeplay_SetParameter(57, 5)
+            youtubeplay_SetParameter(Params.PLAYER_FULL_DIR, 5)
         ElseIf (SystemSettings.ScreenOrientation = ScreenOrientation.Angle0 Or _
             SystemSettings.ScreenOrientation = ScreenOrientation.Angle180) _
             And portrait = False Then
-            youtubeplay_SetParameter(57, 0)
+            youtubeplay_SetParameter(Params.PLAYER_FULL_DIR, 0)
         ElseIf SystemSettings.ScreenOrientation = ScreenOrientation.Angle90 Then
-            youtubeplay_SetParameter(57, 5)
+            youtubeplay_SetParameter(Params.PLAYER_FULL_DIR, 5)
         Else
-            youtubeplay_SetParameter(57, 3)
+            youtubeplay_SetParameter(Params.PLAYER_FULL_DIR, 3)
         End If
 
         youtubeplay_SetExtents(Me.Left + pVideo.Left, Me.Top + pVideo.Top, pVideo.Width, pVideo.Height)
@@ -214,11 +214,11 @@ Public Class fPlayer
 
     Private Sub uiStop_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles uiStop.Click
         ' Either failure returns early, leaving the timer running and the label unchanged.
-        If youtubeplay_SetParameter(178, -1) <> 0 Then
+        If youtubeplay_SetParameter(Params.PLAYER_STOP, -1) <> ERR_NONE Then
             MsgBox("Failed to stop")
             Exit Sub
         End If
-        If youtubeplay_SetPosition(1, 0) <> 0 Then
+        If youtubeplay_SetPosition(1, 0) <> ERR_NONE Then
             MsgBox("Failed to set to beginning")
             Exit Sub
         End If
@@ -251,32 +251,32 @@ Public Class fPlayer
         Dim vol As Integer
 
         If e.KeyCode = Keys.Up Then
-            error_ = youtubeplay_GetParameter(64, vol)
+            error_ = youtubeplay_GetParameter(Params.PLAYER_VOLUME, vol)
             ' Steps of 5 clamped to 0..100, matching trackVol: 97 goes to 100, 3 goes to 0.
             If vol <= 95 Then
                 vol += 5
             Else
                 vol = 100
             End If
-            error_ = youtubeplay_SetParameter(64, vol)
+            error_ = youtubeplay_SetParameter(Params.PLAYER_VOLUME, vol)
         End If
 
         If e.KeyCode = Keys.Down Then
-            error_ = youtubeplay_GetParameter(64, vol)
+            error_ = youtubeplay_GetParameter(Params.PLAYER_VOLUME, vol)
             If vol >= 5 Then
                 vol -= 5
             Else
                 vol = 0
             End If
-            error_ = youtubeplay_SetParameter(64, vol)
+            error_ = youtubeplay_SetParameter(Params.PLAYER_VOLUME, vol)
         End If
 
         If e.KeyCode = Keys.Left Then
-            error_ = youtubeplay_SetParameter(154, -1)
+            error_ = youtubeplay_SetParameter(Params.PLAYER_MOVEBACK, -1)
         End If
 
         If e.KeyCode = Keys.Right Then
-            error_ = youtubeplay_SetParameter(155, -1)
+            error_ = youtubeplay_SetParameter(Params.PLAYER_MOVEFFWD, -1)
         End If
 
         If e.KeyCode = Keys.Enter Then
