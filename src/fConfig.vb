@@ -7,7 +7,7 @@ Public Class fConfig
     End Sub
 
     Private Sub uiMenuOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles uiMenuOk.Click
-        Dim assemPath As String = System.Reflection.Assembly.GetExecutingAssembly().GetName().CodeBase.ToString()
+        Dim assemPath As String = System.Reflection.Assembly.GetExecutingAssembly().GetName().CodeBase
         If (Me.chkMP4.Checked = True) Then
             ' If the external player is missing, the box is cleared before saving, so MP4 is
             ' stored as False.
@@ -67,9 +67,6 @@ Public Class fConfig
         Me.trackResults.Value = intSetting
 
         intSetting = Microsoft.Win32.Registry.GetValue("HKEY_LOCAL_MACHINE\Software\youtubeplay\dotnet", "AVOffset", 0)
-        If intSetting = 0 Then
-            intSetting = 0
-        End If
         Me.trackAVOffset.Value = intSetting
 
         Me.chkMP4.Checked = Microsoft.Win32.Registry.GetValue("HKEY_LOCAL_MACHINE\Software\youtubeplay\dotnet", "MP4", False)

@@ -93,7 +93,6 @@ partial Public Class fMain
 
         Dim j As Integer
         Dim utility As New cUtility
-        j = 0
         Dim thumbList As New ImageList
 
         ' clear current results
@@ -132,7 +131,6 @@ partial Public Class fMain
 
         ' store the thumbnails
         j = 0
-        uiResults.LargeImageList = thumbList
         While j <> results.Length
             ' tell the user how many thumbnails are left
             uiProgress.Text = "Downloading thumbnail " & j + 1 & " of " & results.Length
@@ -229,7 +227,7 @@ partial Public Class fMain
                 uiProgress.Text = "Running HTC Streaming Media"
                 Application.DoEvents()
 
-                Dim proc As Process = Process.Start("\Windows\StreamingPlayer.exe", sp)
+                Process.Start("\Windows\StreamingPlayer.exe", sp)
 
                 uiProgress.Text = "Ready"
                 ' Exit here so the FLV player does not also start.

@@ -51,11 +51,10 @@ Public Class fPlayer
         ' Lets the label repaint before the open call blocks the UI thread.
         Application.DoEvents()
 
-        Dim error_ As Integer
-        error_ = youtubeplay_SetParameter(Params.PLAYER_BUFFER_SIZE, mMain.globConfig.trackBuffer.Value)
+        youtubeplay_SetParameter(Params.PLAYER_BUFFER_SIZE, mMain.globConfig.trackBuffer.Value)
         ' The offset is divided by 1000 and scaled by 2^14, for example 250 gives 0.25 * 16384 =
         ' 4096. Return codes of these setup calls are ignored.
-        error_ = youtubeplay_SetAdvanced(Advanced.ADVANCED_AVOFFSET, CInt(mMain.globConfig.trackAVOffset.Value / 1000 * (2 ^ 14)))
+        youtubeplay_SetAdvanced(Advanced.ADVANCED_AVOFFSET, CInt(mMain.globConfig.trackAVOffset.Value / 1000 * (2 ^ 14)))
 
         ' Picture rectangle is pVideo's position offset by the form's, the same rectangle
         ' fPlayer_Resize sends to SetExtents.
@@ -64,8 +63,8 @@ Public Class fPlayer
             Exit Sub
         End If
 
-        error_ = youtubeplay_SetParameter(Params.PLAYER_REPEAT, 0)
-        error_ = youtubeplay_SetPosition(1, 0)
+        youtubeplay_SetParameter(Params.PLAYER_REPEAT, 0)
+        youtubeplay_SetPosition(1, 0)
 
         PlayVideo()
     End Sub
@@ -247,36 +246,35 @@ Public Class fPlayer
     End Sub
 
     Public Sub fPlayer_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
-        Dim error_ As Integer
         Dim vol As Integer
 
         If e.KeyCode = Keys.Up Then
-            error_ = youtubeplay_GetParameter(Params.PLAYER_VOLUME, vol)
+            youtubeplay_GetParameter(Params.PLAYER_VOLUME, vol)
             ' Steps of 5 clamped to 0..100, matching trackVol: 97 goes to 100, 3 goes to 0.
             If vol <= 95 Then
                 vol += 5
             Else
                 vol = 100
             End If
-            error_ = youtubeplay_SetParameter(Params.PLAYER_VOLUME, vol)
+            youtubeplay_SetParameter(Params.PLAYER_VOLUME, vol)
         End If
 
         If e.KeyCode = Keys.Down Then
-            error_ = youtubeplay_GetParameter(Params.PLAYER_VOLUME, vol)
+            youtubeplay_GetParameter(Params.PLAYER_VOLUME, vol)
             If vol >= 5 Then
                 vol -= 5
             Else
                 vol = 0
             End If
-            error_ = youtubeplay_SetParameter(Params.PLAYER_VOLUME, vol)
+            youtubeplay_SetParameter(Params.PLAYER_VOLUME, vol)
         End If
 
         If e.KeyCode = Keys.Left Then
-            error_ = youtubeplay_SetParameter(Params.PLAYER_MOVEBACK, -1)
+            youtubeplay_SetParameter(Params.PLAYER_MOVEBACK, -1)
         End If
 
         If e.KeyCode = Keys.Right Then
-            error_ = youtubeplay_SetParameter(Params.PLAYER_MOVEFFWD, -1)
+            youtubeplay_SetParameter(Params.PLAYER_MOVEFFWD, -1)
         End If
 
         If e.KeyCode = Keys.Enter Then
