@@ -6,7 +6,7 @@ partial Public Class fMain
     Inherits System.Windows.Forms.Form
 
 
-    Private Sub lResults_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles uiResults.SelectedIndexChanged
+    Private Sub uiResults_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles uiResults.SelectedIndexChanged
         ' selected item changed, update info
         Dim i As Integer
         ' Nothing is selected, so the info text is left as it is.
@@ -42,8 +42,8 @@ partial Public Class fMain
     ' *** Constants
     Private Const infoText = "Click thumbnail for info"
 
-    Private Sub fMain_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Shown
-        ' form load; runs once the form is shown, since a form hidden in its Load event shows all the same
+    Private Sub fMain_Shown(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Shown
+        ' form shown; start-up runs here, since a form hidden in its Load event shows all the same
 
         player = New fPlayer()
         ' When a file name was passed in, the player opens at once and the main form stays hidden.
@@ -463,7 +463,7 @@ partial Public Class fMain
         uiProgress.Text = "Extracting MP3"
         Application.DoEvents()
         Try
-            Using flv As New flvextract.FLVFile(fileName)
+            Using flv As New FLVExtract.FLVFile(fileName)
                 ' save streams, audio only
                 flv.ExtractStreams(True, False, False)
             End Using
